@@ -235,6 +235,7 @@ Partial Public Class frmAVRBlueProg
         PARAM_RESET_POLARITY = &H9E
         PARAM_CONTROLLER_INIT = &H9F
         ANSWER_CKSUM_ERROR = &HB0
+        strCurVerz = My.Application.Info.DirectoryPath
 
         ' A short file makes ReadLine return Nothing. VB string "=" treats Nothing like "", so no
         ' entry below matches and that combo box keeps no selection.
