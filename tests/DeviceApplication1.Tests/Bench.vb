@@ -15,6 +15,9 @@ Imports Xunit
 Public Class Bench
     Implements IDisposable
 
+    ''' <summary>The settings file in the program's folder, which is also the working folder.</summary>
+    Public Shared ReadOnly SettingsFile As String = Path.Combine(Path.GetDirectoryName(GetType(frmAVRBlueProg).Assembly.Location), "comsetting.cfg")
+
     Public ReadOnly Form As frmAVRBlueProg
     Private ReadOnly Helpers As New List(Of Process)
 
@@ -61,8 +64,7 @@ Public Class Bench
         Next
         File.Delete("COM1")
         File.Delete("programmer")
-        ' The program's folder is the working folder here, and a Connect saves its settings there.
-        File.Delete("comsetting.cfg")
+        File.Delete(SettingsFile)
     End Sub
 
     Private Shared Function Start(ByVal strProgram As String, ByVal strArguments As String) As Process
