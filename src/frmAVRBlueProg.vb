@@ -313,14 +313,19 @@ Partial Public Class frmAVRBlueProg
                 Try
                     SerialPort1.PortName = strComport
                     SerialPort1.BaudRate = lBaudrate
+                    If strParity = "None" Then SerialPort1.Parity = IO.Ports.Parity.None
+                    If strParity = "Odd" Then SerialPort1.Parity = IO.Ports.Parity.Odd
+                    If strParity = "Even" Then SerialPort1.Parity = IO.Ports.Parity.Even
+                    If strParity = "Mark" Then SerialPort1.Parity = IO.Ports.Parity.Mark
+                    If strParity = "Space" Then SerialPort1.Parity = IO.Ports.Parity.Space
                     SerialPort1.DataBits = 8
                     SerialPort1.StopBits = IO.Ports.StopBits.One
                     SerialPort1.Open()
                 Catch ex As Exception
-
+                    txtStatusComSetting.Text = "Status: " & ex.Message
                 End Try
 
-                ' Open errors are swallowed by the empty Catch, so IsOpen is the only sign that
+                ' An open error is shown in the status text, and IsOpen is the only sign that
                 ' connecting worked. The UI is switched to connected only here.
                 If SerialPort1.IsOpen = True Then
                     txtStatusComSetting.Text = "Status: Connected..."
@@ -415,7 +420,7 @@ Partial Public Class frmAVRBlueProg
                     End With
                     SerialPort1.Open()
                 Catch ex As Exception
-
+                    txtStatusComSetting.Text = "Status: " & ex.Message
                 End Try
             End If
 
@@ -697,7 +702,7 @@ Partial Public Class frmAVRBlueProg
         BufferTX(5) = TOKEN
         BufferTX(6) = CMD_LEAVE_PROGMODE_ISP
         BufferTX(7) = IspLeaveProgMode_preDelay
-        BufferTX(8) = IspLeaveProgMode_preDelay
+        BufferTX(8) = IspLeaveProgMode_postDelay
         BufferTX(9) = CHECKSUM
         SerialPort1.Write(BufferTX, 1, 9)
     End Sub

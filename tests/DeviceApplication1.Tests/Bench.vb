@@ -52,6 +52,11 @@ Public Class Bench
         Click("TabComSetting", "cmdConnectDisconnect")
     End Sub
 
+    ''' <summary>The form's own serial port.</summary>
+    Public Function Port() As IO.Ports.SerialPort
+        Return CType(GetType(frmAVRBlueProg).GetProperty("SerialPort1", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Form), IO.Ports.SerialPort)
+    End Function
+
     Public Function Text(ByVal strName As String) As String
         Return Find(Of Control)(strName).Text
     End Function

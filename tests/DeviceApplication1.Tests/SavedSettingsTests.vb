@@ -15,14 +15,15 @@ Public Class SavedSettingsTests
 
     <Fact>
     Public Sub SavedAutoConnectOpensThePortAtLoad()
-        File.WriteAllLines(Bench.SettingsFile, {"COM1", "57600", "None", "AutoConnectON"})
+        File.WriteAllLines(Bench.SettingsFile, {"COM1", "57600", "Even", "AutoConnectON"})
         Using Bench As New Bench()
             Assert.Equal("Status: Connected...", Bench.Text("txtStatusComSetting"))
             Assert.True(Bench.Find(Of CheckBox)("chkAutoConnect").Checked)
             For Each strCombo As String In {"cmbComPort", "cmbBaudrate", "cmbParity"}
                 Assert.False(Bench.Find(Of ComboBox)(strCombo).Enabled)
             Next
-            Assert.Equal({"COM1", "57600", "None"}, {Bench.Text("cmbComPort"), Bench.Text("cmbBaudrate"), Bench.Text("cmbParity")})
+            Assert.Equal({"COM1", "57600", "Even"}, {Bench.Text("cmbComPort"), Bench.Text("cmbBaudrate"), Bench.Text("cmbParity")})
+            Assert.Equal(IO.Ports.Parity.Even, Bench.Port().Parity)
         End Using
     End Sub
 
