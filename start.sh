@@ -1,7 +1,8 @@
 #!/usr/bin/env bash
 # Builds the program and starts it in its folder on a serial cable made by socat, whose end COM1
 # lies there, with the stand-in programmer of stubs/ on the other end. The helpers end with it.
-# Use: bash start.sh [ATtiny13|ATtiny26|ATmega128], the chip attached to the programmer (ATtiny26).
+# Use: bash start.sh [ATtiny13|ATtiny26|ATmega8|ATmega16|ATmega32|ATmega128], the chip attached to
+# the programmer (ATtiny26).
 set -e
 cd "$(dirname "$0")"
 gcc -shared -fPIC -o stubs/modemlines.so stubs/modemlines.c -ldl

@@ -159,6 +159,9 @@ Partial Public Class frmAVRBlueProg
         Me.cmbDevice.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDown
         Me.cmbDevice.Items.Add("ATtiny13")
         Me.cmbDevice.Items.Add("ATtiny26")
+        Me.cmbDevice.Items.Add("ATmega8")
+        Me.cmbDevice.Items.Add("ATmega16")
+        Me.cmbDevice.Items.Add("ATmega32")
         Me.cmbDevice.Items.Add("ATmega128")
         Me.cmbDevice.Location = New System.Drawing.Point(7, 144)
         Me.cmbDevice.Name = "cmbDevice"

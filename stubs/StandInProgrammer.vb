@@ -2,7 +2,8 @@
 ' rebuilt here). It opens its end of the cable, reads each frame that the program writes (&H1B,
 ' sequence, size high, size low, &H0E, body, XOR of all bytes before it) and answers in the same
 ' framing with the same sequence number and the body [command, status, data...].
-' Use: mono StandInProgrammer.exe <cable end> [ATtiny13|ATtiny26|ATmega128], ATtiny26 by default.
+' Use: mono StandInProgrammer.exe <cable end> [ATtiny13|ATtiny26|ATmega8|ATmega16|ATmega32|ATmega128],
+' ATtiny26 by default.
 Imports System.IO
 
 Module StandInProgrammer
@@ -15,11 +16,15 @@ Module StandInProgrammer
     Const PROGRAMMER_NAME As String = "ISP_STUB"
 
     Private Signature() As Byte
+    Private bProgMode As Boolean
 
     Sub Main(ByVal args() As String)
         Dim strChip As String = If(args.Length > 1, args(1), "ATtiny26")
         If strChip = "ATtiny13" Then Signature = New Byte() {&H1E, &H90, &H7}
         If strChip = "ATtiny26" Then Signature = New Byte() {&H1E, &H91, &H9}
+        If strChip = "ATmega8" Then Signature = New Byte() {&H1E, &H93, &H7}
+        If strChip = "ATmega16" Then Signature = New Byte() {&H1E, &H94, &H3}
+        If strChip = "ATmega32" Then Signature = New Byte() {&H1E, &H95, &H2}
         If strChip = "ATmega128" Then Signature = New Byte() {&H1E, &H97, &H2}
         If Signature Is Nothing Then
             Console.Error.WriteLine("Unknown chip: " & strChip)
@@ -62,9 +67,18 @@ Module StandInProgrammer
                 If Body(1) = &H91 Then Return {Command, STATUS_CMD_OK, &H2} ' PARAM_SW_MAJOR
                 If Body(1) = &H92 Then Return {Command, STATUS_CMD_OK, &HA} ' PARAM_SW_MINOR
                 Return {Command, STATUS_CMD_FAILED}
-            Case &H10, &H11, &H12 ' CMD_ENTER_PROGMODE_ISP, CMD_LEAVE_PROGMODE_ISP, CMD_CHIP_ERASE_ISP
+            Case &H10 ' CMD_ENTER_PROGMODE_ISP: in one of synchLoops tries the chip answers
+                ' Programming Enable (&HAC, &H53, ...) with &H53 as its third byte, which the
+                ' programmer looks for at pollIndex with pollValue.
+                bProgMode = Body(4) > 0 And Body(6) = &H53 And Body(7) = 3 And Body(8) = &HAC And Body(9) = &H53
+                Return {Command, If(bProgMode, STATUS_CMD_OK, STATUS_CMD_FAILED)}
+            Case &H11 ' CMD_LEAVE_PROGMODE_ISP
+                bProgMode = False
                 Return {Command, STATUS_CMD_OK}
+            Case &H12 ' CMD_CHIP_ERASE_ISP
+                Return {Command, If(bProgMode, STATUS_CMD_OK, STATUS_CMD_FAILED)}
             Case &H1B ' CMD_READ_SIGNATURE_ISP: the body's cmd3 byte is the address
+                If Not bProgMode Then Return {Command, STATUS_CMD_FAILED}
                 Return {Command, STATUS_CMD_OK, Signature(Body(4)), STATUS_CMD_OK}
             Case Else
                 Return {Command, STATUS_CMD_UNKNOWN}

@@ -57,4 +57,16 @@ Public Class DeviceTests
             Assert.Equal("Erase OK", Bench.Text("txtErase"))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub AnAtmega8IsMatchedAndErased()
+        Using Bench As New Bench("ATmega8")
+            Bench.Connect()
+            Bench.Find(Of ComboBox)("cmbDevice").SelectedItem = "ATmega8"
+            Bench.Click("TabDevice", "cmdSignatur")
+            Assert.Equal("0x1E,0x93,0x7" & vbCrLf & "Match Selected Device", Bench.Text("txtSignature"))
+            Bench.Click("TabDevice", "cmdEraseDevice")
+            Assert.Equal("Erase OK", Bench.Text("txtErase"))
+        End Using
+    End Sub
 End Class
