@@ -633,10 +633,9 @@ Partial Public Class frmAVRBlueProg
                 Thread.Sleep(200)
                 If SerialPort1.BytesToRead > 7 Then
                     SerialPort1.Read(BufferRX, 1, SerialPort1.BytesToRead)
-                    ' Success requires reply byte 6 to echo CMD_CHIP_ERASE_ISP (&H12) and byte 7
-                    ' to equal STATUS_CMD_OK. A full reply with any other status leaves txtErase
-                    ' empty.
-                    If BufferRX(6) = &H12 And BufferRX(7) = &H0 Then
+                    ' Success requires reply byte 6 to echo CMD_CHIP_ERASE_ISP and byte 7 to equal
+                    ' STATUS_CMD_OK. A full reply with any other status leaves txtErase empty.
+                    If BufferRX(6) = CMD_CHIP_ERASE_ISP And BufferRX(7) = STATUS_CMD_OK Then
                         txtErase.Text = "Erase OK"
                     End If
                 Else
