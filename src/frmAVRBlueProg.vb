@@ -239,8 +239,8 @@ Partial Public Class frmAVRBlueProg
 
         ' A short file makes ReadLine return Nothing. VB string "=" treats Nothing like "", so no
         ' entry below matches and that combo box keeps no selection.
-        If System.IO.File.Exists((strCurVerz & "\" & DATEINAME)) = True Then
-            objDateiLeser = New System.IO.StreamReader((strCurVerz & "\" & DATEINAME))
+        If System.IO.File.Exists(strCurVerz & "\" & DATEINAME) = True Then
+            objDateiLeser = New System.IO.StreamReader(strCurVerz & "\" & DATEINAME)
             strComport = objDateiLeser.ReadLine()
             strBaudrate = objDateiLeser.ReadLine()
             strParity = objDateiLeser.ReadLine()
@@ -437,7 +437,7 @@ Partial Public Class frmAVRBlueProg
             cmbParity.Enabled = False
             cmdConnectDisconnect.Text = "Disconnect"
 
-            objDateiMacher = New System.IO.StreamWriter((strCurVerz & "\" & DATEINAME))
+            objDateiMacher = New System.IO.StreamWriter(strCurVerz & "\" & DATEINAME)
             objDateiMacher.Write(strComport & ControlChars.CrLf)
             ' The rate is written as a number, so "2400" etc. match the string checks in Load.
             objDateiMacher.Write(lBaudrate & ControlChars.CrLf)
