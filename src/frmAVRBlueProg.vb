@@ -962,7 +962,9 @@ Partial Public Class frmAVRBlueProg
             IspResetPolarity_value = &H1
         End If
 
-        If cmbDevice.Text = "ATtiny26" Then
+        ' ATmega8, ATmega16 and ATmega32 share these values, except the flash and EEPROM block sizes
+        ' and delays, which their own blocks below set again.
+        If cmbDevice.Text = "ATtiny26" Or cmbDevice.Text = "ATmega8" Or cmbDevice.Text = "ATmega16" Or cmbDevice.Text = "ATmega32" Then
             IspEnterProgMode_timeout = &HC8
             IspEnterProgMode_stabDelay = &H64
             IspEnterProgMode_cmdexeDelay = &H19
@@ -993,51 +995,6 @@ Partial Public Class frmAVRBlueProg
             IspProgramEeprom_mode = &H4
             IspProgramEeprom_blockSize = &H40
             IspProgramEeprom_delay = &HA
-            IspProgramEeprom_cmd1 = &HC0
-            IspProgramEeprom_cmd2 = &H0
-            IspProgramEeprom_cmd3 = &HA0
-            IspProgramEeprom_pollVal1 = &HFF
-            IspProgramEeprom_pollVal2 = &HFF
-
-            IspReadFlash_blockSize = &H100
-            IspReadEeprom_blockSize = &H100
-
-            IspReadFuse_pollIndex = &H4
-            IspReadLock_pollIndex = &H4
-            IspReadSign_pollIndex = &H4
-            IspReadOsccal_pollIndex = &H4
-
-            IspResetPolarity_value = &H1
-        End If
-
-        If cmbDevice.Text = "ATmega8" Or cmbDevice.Text = "ATmega16" Or cmbDevice.Text = "ATmega32" Then
-            ' The three differ only in the flash and EEPROM block sizes and delays set below.
-            IspEnterProgMode_timeout = &HC8
-            IspEnterProgMode_stabDelay = &H64
-            IspEnterProgMode_cmdexeDelay = &H19
-            IspEnterProgMode_synchLoops = &H20
-            IspEnterProgMode_byteDelay = &H0
-            IspEnterProgMode_pollIndex = &H3
-            IspEnterProgMode_pollValue = &H53
-            IspEnterProgMode_cmd1 = &HAC
-            IspEnterProgMode_cmd2 = &H53
-            IspEnterProgMode_cmd3 = &H0
-            IspEnterProgMode_cmd4 = &H0
-
-            IspLeaveProgMode_preDelay = &H1
-            IspLeaveProgMode_postDelay = &H1
-
-            IspChipErase_eraseDelay = &HA
-            IspChipErase_pollMethod = &H0
-
-            IspProgramFlash_mode = &H21
-            IspProgramFlash_cmd1 = &H40
-            IspProgramFlash_cmd2 = &H4C
-            IspProgramFlash_cmd3 = &H20
-            IspProgramFlash_pollVal1 = &HFF
-            IspProgramFlash_pollVal2 = &H0
-
-            IspProgramEeprom_mode = &H4
             IspProgramEeprom_cmd1 = &HC0
             IspProgramEeprom_cmd2 = &H0
             IspProgramEeprom_cmd3 = &HA0
